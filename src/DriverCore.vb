@@ -40,8 +40,9 @@ Public Class DriverCore
 
     Public Shared Function OpenShellFile(ByVal FrmHwnd As IntPtr, ByVal FileName As String) As Boolean
         ' ShellExecute returns a value above 32 on success; 32 or less is an error code. Show
-        ' command 0 opens with a hidden window.
-        Return ShellExecute(FrmHwnd, "open", FileName, Nothing, Nothing, 0) > 32
+        ' command 0 opens with a hidden window. No parameters and no directory are passed as
+        ' empty strings, which Windows reads as it reads Nothing.
+        Return ShellExecute(FrmHwnd, "open", FileName, "", "", 0) > 32
     End Function
 
     Public Shared Function SendAMail(ByVal SmptProvider As String, ByVal From As String, ByVal MailText As String, ByVal MessageTp As MailMessageType) As Boolean

@@ -28,6 +28,8 @@ Partial Class frmmain
         Me.mnuRefreshList = New System.Windows.Forms.ToolStripMenuItem
         Me.ToolStripMenuItem2 = New System.Windows.Forms.ToolStripSeparator
         Me.mnuExit = New System.Windows.Forms.ToolStripMenuItem
+        Me.mnuSendMail = New System.Windows.Forms.ToolStripMenuItem
+        Me.mnuOnLineHelp = New System.Windows.Forms.ToolStripMenuItem
         Me.statusbar = New System.Windows.Forms.StatusStrip
         Me.descLabel = New System.Windows.Forms.ToolStripStatusLabel
         Me.drvInfo = New System.Windows.Forms.ToolStripStatusLabel
@@ -55,7 +57,7 @@ Partial Class frmmain
         '
         'MenuStrip1
         '
-        Me.MenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuDrivers})
+        Me.MenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuDrivers, Me.mnuSendMail, Me.mnuOnLineHelp})
         Me.MenuStrip1.Location = New System.Drawing.Point(0, 0)
         Me.MenuStrip1.Name = "MenuStrip1"
         Me.MenuStrip1.Size = New System.Drawing.Size(706, 24)
@@ -100,6 +102,18 @@ Partial Class frmmain
         Me.mnuExit.Name = "mnuExit"
         Me.mnuExit.Size = New System.Drawing.Size(218, 22)
         Me.mnuExit.Text = "Esci da Prompt Drivers Backup"
+        '
+        'mnuSendMail
+        '
+        Me.mnuSendMail.Name = "mnuSendMail"
+        Me.mnuSendMail.Size = New System.Drawing.Size(128, 20)
+        Me.mnuSendMail.Text = "Scrivi all'autore"
+        '
+        'mnuOnLineHelp
+        '
+        Me.mnuOnLineHelp.Name = "mnuOnLineHelp"
+        Me.mnuOnLineHelp.Size = New System.Drawing.Size(44, 20)
+        Me.mnuOnLineHelp.Text = "Guida"
         '
         'statusbar
         '
@@ -323,6 +337,8 @@ Partial Class frmmain
     Friend WithEvents mnuRefreshList As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ToolStripMenuItem2 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents mnuExit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSendMail As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuOnLineHelp As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents cmdListAll As System.Windows.Forms.Button
     Friend WithEvents cmdListMicrosoft As System.Windows.Forms.Button
     Friend WithEvents cmdListOther As System.Windows.Forms.Button

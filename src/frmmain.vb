@@ -110,6 +110,8 @@ Public Class frmmain
             mnuUnSelectAll.Text = msgstrings(mnuUnSelectAll.Name)
             mnuExpand.Text = msgstrings(mnuExpand.Name)
             mnuCollapse.Text = msgstrings(mnuCollapse.Name)
+            mnuSendMail.Text = msgstrings(mnuSendMail.Name)
+            mnuOnLineHelp.Text = msgstrings(mnuOnLineHelp.Name)
             drvInfo.Text = msgstrings("drvInfo")
             Return True
         Catch ex As Exception
@@ -360,7 +362,7 @@ Public Class frmmain
         End If
     End Sub
 
-    Private Sub mnuSendMail_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuSendMail_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSendMail.Click
         sendmail.Show()
     End Sub
 
@@ -417,7 +419,7 @@ Public Class frmmain
         Me.LoadHardwareList(Provider.AllProviders)
     End Sub
 
-    Private Sub mnuOnLineHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuOnLineHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuOnLineHelp.Click
         Dim fileToFind As String
         ' The help page is looked up by culture, for example "<app folder>\Help\it-IT\Help.htm".
         ' The en-US page is the fallback. If neither exists, nothing opens.
