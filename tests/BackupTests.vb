@@ -43,8 +43,4 @@ Public Class BackupTests
                            End Sub)
         Assert.False(Result)
     End Sub
-
-    Private Shared Function Names(ByVal Nodes As TreeNodeCollection) As String
-        Return String.Join("|", Nodes.Cast(Of TreeNode).Select(Function(Node) Node.Text))
-    End Function
 End Class

@@ -1,9 +1,5 @@
 Public Class MainWindowTests
 
-    Private Shared Function Names(ByVal Nodes As TreeNodeCollection) As String
-        Return String.Join("|", Nodes.Cast(Of TreeNode).Select(Function(Node) Node.Text))
-    End Function
-
     <Fact>
     Public Sub ShownListsEachDriverWithItsFiles()
         Dim Listed As String = Nothing, Count As String = Nothing, Files As String = Nothing
@@ -72,7 +68,7 @@ Public Class MainWindowTests
 
     <Fact>
     Public Sub SaveOpensTheBackupWindowWithTheSelectedDrivers()
-        Dim Listed As String = Nothing, Counted As String = Nothing, CanStart As Boolean
+        Dim Listed As String = Nothing, Counted As String = Nothing, CanStart As Boolean, Closed As Boolean
         Start({"-CMPOff"}, Sub(Main)
                                Main.hardlist.Nodes(0).Checked = False
                                Main.cmdSave.PerformClick()
@@ -80,10 +76,13 @@ Public Class MainWindowTests
                                Listed = Names(Forms.frmsave.treeLog.Nodes)
                                Counted = Forms.frmsave.lblDrvSelected.Text
                                CanStart = Forms.frmsave.Button1.Enabled
+                               Forms.frmsave.Button2.PerformClick()
+                               Closed = Not Forms.frmsave.Visible
                            End Sub)
         Assert.Equal("Contoso Graphics 3000|Fabrikam Ethernet Adapter|Standard PS/2 Keyboard", Listed)
         Assert.Equal("3     drivers selected", Counted)
         Assert.True(CanStart)
+        Assert.True(Closed)
     End Sub
 
     <Fact>

@@ -122,6 +122,13 @@ End Class
 
 Friend Module Events
     ''' <summary>
+    ''' The texts of the nodes, joined with "|".
+    ''' </summary>
+    Public Function Names(ByVal Nodes As TreeNodeCollection) As String
+        Return String.Join("|", Nodes.Cast(Of TreeNode).Select(Function(Node) Node.Text))
+    End Function
+
+    ''' <summary>
     ''' Raises a control's event as a mouse would, through its protected On... method.
     ''' </summary>
     Public Sub Raise(ByVal Ctrl As Control, ByVal Method As String, ByVal Args As EventArgs)
