@@ -17,9 +17,10 @@ Friend Module StandIns
                     Dir = Path.GetDirectoryName(Dir.TrimEnd("/"c))
                 Loop
                 Environment.SetEnvironmentVariable("windir", Path.Combine(Dir, "stubs", "windows"))
+                Dim Source As String = Path.Combine(Dir, "stubs", "registry")
                 Dim Registry As String = Path.Combine(Path.GetTempPath(), "DriverBackupTests-" & Guid.NewGuid().ToString("N"))
-                For Each RegFile As String In Directory.GetFiles(Path.Combine(Dir, "stubs", "registry"), "*", SearchOption.AllDirectories)
-                    Dim Target As String = Registry & RegFile.Substring(Path.Combine(Dir, "stubs", "registry").Length)
+                For Each RegFile As String In Directory.GetFiles(Source, "*", SearchOption.AllDirectories)
+                    Dim Target As String = Registry & RegFile.Substring(Source.Length)
                     Directory.CreateDirectory(Path.GetDirectoryName(Target))
                     File.Copy(RegFile, Target)
                 Next
