@@ -83,10 +83,10 @@ Partial Public Class INFParser
                             If value.Args.Count > 1 Then
                                 OrigName = value.Args.Item(1)
                             End If
-                            ' The DestinationDirs folder is tried first. Only a hit there sets
-                            ' IsRight.
+                            ' The DestinationDirs folder is tried first, when there is one. Only a
+                            ' hit there sets IsRight.
                             Dim CmpltFileName As String = FilesDir + "\" + value.Args.Item(0)
-                            If IO.File.Exists(CmpltFileName) Then
+                            If Not String.IsNullOrEmpty(FilesDir) AndAlso IO.File.Exists(CmpltFileName) Then
                                 FileList.Add(New InfFile(value.Args.Item(0), CmpltFileName, OrigName, True, True))
                             Else
                                 CmpltFileName = FindFile(value.Args.Item(0))
@@ -121,12 +121,13 @@ Partial Public Class INFParser
 
             Dim Section As InfSection
             Dim prop As New InfProperty
-            ' With LCID 1033, the lookup tries [Strings.1033], then [Strings.0003], then
-            ' [Strings]. Each miss raises a LoadSection event.
-            Dim localeCode As String = CultureInfo.CurrentCulture.LCID.ToString
+            ' INF language IDs are four hexadecimal digits: with LCID 1033, the lookup tries
+            ' [Strings.0409], then the primary language's [Strings.0009], then [Strings]. Each miss
+            ' raises a LoadSection event.
+            Dim localeCode As String = CultureInfo.CurrentCulture.LCID.ToString("X4")
             Section = LoadSection("Strings." + localeCode)
             If Section Is Nothing Then
-                Section = LoadSection("Strings." + String.Format("000{0}", localeCode.Substring(localeCode.Length - 1, 1)))
+                Section = LoadSection("Strings." + (CultureInfo.CurrentCulture.LCID And &H3FF).ToString("X4"))
                 If Section Is Nothing Then
                     Section = LoadSection("Strings")
                 End If
@@ -141,9 +142,11 @@ Partial Public Class INFParser
                 Return Nothing
             End If
 
-            ' Returns the text between the outer quotes. An unquoted value gives "". Errors give
-            ' Nothing without an event.
-            Return Regex.Match(prop.Args.Item(0), """+(?<string>.+)""+").Groups("string").Value
+            ' Returns the text between the outer quotes, or an unquoted value as it stands. Errors
+            ' give Nothing without an event.
+            Dim Quoted As Match = Regex.Match(prop.Args.Item(0), """+(?<string>.+)""+")
+            If Not Quoted.Success Then Return prop.Args.Item(0)
+            Return Quoted.Groups("string").Value
         Catch ex As Exception
             Return Nothing
         End Try

@@ -43,7 +43,7 @@ Public Class DriverCoreTests
     End Sub
 
     <Fact>
-    Public Sub DirTreeStopsWhenTheCallbackSaysSo()
+    Public Sub DirTreeVisitsEachFolderOnceAndStopsWhenTheCallbackSaysSo()
         Dim Visited As New List(Of String)
         DriverCore.DirTree(WinDir, Function(Dir)
                                        Visited.Add(Dir)
@@ -55,6 +55,7 @@ Public Class DriverCoreTests
                                        Return Stopped.Count < 2
                                    End Function)
         Assert.Contains(Visited, Function(Dir) Dir.EndsWith("drivers"))
+        Assert.Equal(Visited.Distinct(), Visited)
         Assert.Equal(2, Stopped.Count)
     End Sub
 

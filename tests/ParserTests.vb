@@ -73,10 +73,11 @@ Public Class ParserTests
         Dim Saved As CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
         Threading.Thread.CurrentThread.CurrentCulture = New CultureInfo("en-US")
         Try
-            Dim Localized As INFParser = INFParser.LoadFile(InfFile("[Version]", "[Strings.1033]", "Name=""Local""", "[Strings]", "Name=""Plain"""))
-            Dim Neutral As INFParser = INFParser.LoadFile(InfFile("[Version]", "[Strings.0003]", "Name=""Neutral""", "[Strings]", "Name=""Plain"""))
+            Dim Localized As INFParser = INFParser.LoadFile(InfFile("[Version]", "[Strings.0409]", "Name=""Local""", "Bare=Not quoted", "[Strings]", "Name=""Plain"""))
+            Dim Neutral As INFParser = INFParser.LoadFile(InfFile("[Version]", "[Strings.0009]", "Name=""Neutral""", "[Strings]", "Name=""Plain"""))
             Dim Plain As INFParser = Stand("oem1.inf")
             Assert.Equal("Local", Localized.InfGetString("%Name%"))
+            Assert.Equal("Not quoted", Localized.InfGetString("%Bare%"))
             Assert.Equal("Neutral", Neutral.InfGetString("Name"))
             Assert.Equal("Contoso Ltd.", Plain.InfGetString("%Contoso%"))
             Assert.Null(Plain.InfGetString("%Missing%"))
