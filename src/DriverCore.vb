@@ -141,23 +141,23 @@ Public Class DriverCore
             Return Classes
         Catch ex As Exception
             If RegClasses IsNot Nothing Then RegClasses.Close()
-            If ClassKey IsNot Nothing Then RegClasses.Close()
+            If ClassKey IsNot Nothing Then ClassKey.Close()
             Return Nothing
         End Try
     End Function
 
-    Public Shared Sub DirTree(ByVal RootDir As String, ByVal FnEnum As DirFound)
+    Public Shared Sub DirTree(ByVal RootDir As String, ByVal FnEnum As DirFound, Optional ByVal VisitRoot As Boolean = True)
         Try
             If RootDir Is Nothing Then Exit Sub
-            ' The callback returns False to stop. Each subdirectory reaches it twice: once here
-            ' and again as the root of the recursive call below. Any exception, such as access
+            ' The callback returns False to stop. Each subdirectory reaches it once, here; the
+            ' recursive call below does not pass its root again. Any exception, such as access
             ' denied, silently ends the walk at that level.
-            If Not FnEnum(RootDir) Then Exit Sub
+            If VisitRoot AndAlso Not FnEnum(RootDir) Then Exit Sub
             For Each SubDir As String In Directory.GetDirectories(RootDir)
                 ' A False for one subdirectory ends this loop, so its later siblings are not
                 ' visited either.
                 If Not FnEnum(SubDir) Then Exit Sub
-                DirTree(SubDir, FnEnum)
+                DirTree(SubDir, FnEnum, False)
             Next
         Catch ex As Exception
         End Try
@@ -223,13 +223,13 @@ Public Class DriverCore
                     PlatformID)
                 Select Case CurrentPlatform
                     Case PlatformID.Win32NT
-                        ' The class key is opened writable, so listing needs write access to it;
-                        ' if the open throws, the list stays empty.
+                        ' The class key is only read, so it is opened read-only; if the open
+                        ' throws, the list stays empty.
                         RegHd = Registry.LocalMachine.OpenSubKey(My.Settings.DriverKeyXP & _
-                                                                 "\" & ClassID, True)
+                                                                 "\" & ClassID, False)
                     Case PlatformID.Win32Windows
                         RegHd = Registry.LocalMachine.OpenSubKey(My.Settings.DriverKey98 & _
-                                                                 "\" & ClassID, True)
+                                                                 "\" & ClassID, False)
                     Case Else
                         Exit Sub
                 End Select
@@ -238,12 +238,15 @@ Public Class DriverCore
                 Dim HardName As String
                 For Each HardName In RegHd.GetSubKeyNames
                     If String.Compare(HardName, NotValidKey) = 0 Then Continue For
-                    HardwareKey = RegHd.OpenSubKey(HardName, True)
+                    HardwareKey = RegHd.OpenSubKey(HardName, False)
                     If HardwareKey Is Nothing Then Continue For
                     Try
                         hdDesc = TryCast(HardwareKey.GetValue("DriverDesc"), String)
                         ' Entries without a driver description are skipped.
-                        If String.IsNullOrEmpty(hdDesc) Then Continue For
+                        If String.IsNullOrEmpty(hdDesc) Then
+                            HardwareKey.Close()
+                            Continue For
+                        End If
                         ProviderName = TryCast(HardwareKey.GetValue("ProviderName"), String)
                         hdVers = TryCast(HardwareKey.GetValue("DriverVersion"), String)
                         hdDate = TryCast(HardwareKey.GetValue("DriverDate"), String)
@@ -300,7 +303,7 @@ Public Class DriverCore
                 RegHd.Close()
             Catch ex As Exception
                 If RegHd IsNot Nothing Then RegHd.Close()
-                If HardwareKey IsNot Nothing Then RegHd.Close()
+                If HardwareKey IsNot Nothing Then HardwareKey.Close()
             End Try
         End Sub
 

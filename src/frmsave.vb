@@ -94,6 +94,7 @@ Public Class frmsave
         Dim Spaces As String = New String(" ", 50) ' Repeat " " x 50
 
         Log = New List(Of String)
+        logfile = Nothing ' An earlier backup's log is not written again
 
         barStatus.Visible = True
         ' Maximum counts every device, selected or not. Value only advances for selected devices
@@ -170,6 +171,9 @@ Public Class frmsave
                             If infDriverFile.Found Then
                                 If CpFile(infDriverFile.CompleteName, NameDir & "\" & infDriverFile.Name) Then
                                     Log.Add(msgstrings("FILECOPIED") & infDriverFile.Name)
+                                    ' Only a file whose copy worked is counted. With 3 of 4 files
+                                    ' copied, the summary reads 3/4.
+                                    FileCopied += 1
 
                                 Else
                                     Log.Add(msgstrings("CANTCOPYFILE") & infDriverFile.Name)
@@ -178,9 +182,6 @@ Public Class frmsave
                                     errorsOnCopy = True
 
                                 End If
-                                ' This counts every found file, even when its copy failed. With 3
-                                ' of 4 files found, the summary reads 3/4.
-                                FileCopied += 1
                             Else
                                 Log.Add(msgstrings("FILENOTFOUND") & infDriverFile.Name)
                                 Dim ErrNode As TreeNode = DeviceNode.Nodes.Add(msgstrings("FILENOTFOUND") & infDriverFile.Name)
