@@ -239,7 +239,7 @@ Public Class frmmain
     Private Sub AppClose(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
         Try
             RemoveHandler FormClosing, AddressOf AppClose
-            ' Only direct children of the form get handlers, the same set Form1_Load registered.
+            ' Only direct children of the form get handlers, the same set frmmain_Load registered.
             For Each ctrl As Control In Me.Controls
                 RemoveHandler ctrl.MouseMove, AddressOf Me.ControlsMouseMove
 
@@ -263,7 +263,7 @@ Public Class frmmain
         End Try
     End Function
 
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmmain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         If InitializeObjects() = False Then
             Application.Exit()
         Else
@@ -286,21 +286,21 @@ Public Class frmmain
     ''' <summary>
     ''' Carica tutte le periferiche trovate
     ''' </summary>
-    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdListAll.Click
+    Private Sub cmdListAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdListAll.Click
         Me.LoadHardwareList(Provider.AllProviders)
     End Sub
 
     ''' <summary>
     ''' Carica tutte le periferiche di Microsoft
     ''' </summary>
-    Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdListMicrosoft.Click
+    Private Sub cmdListMicrosoft_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdListMicrosoft.Click
         Me.LoadHardwareList(Provider.Microsoft)
     End Sub
 
     ''' <summary>
     ''' Carica tutte le periferiche di Provider non-Microsoft
     ''' </summary>
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdListOther.Click
+    Private Sub cmdListOther_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdListOther.Click
         Me.LoadHardwareList(Provider.Other)
     End Sub
 
@@ -323,19 +323,19 @@ Public Class frmmain
         Me.LoadHardwareList(Provider.AllProviders)
     End Sub
 
-    Private Sub LinkLabel1_LinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lblAdvInfo.LinkClicked
+    Private Sub lblAdvInfo_LinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lblAdvInfo.LinkClicked
         If Me.currDrvSelected Is Nothing = False Then
             ' The details form opens only after a device node has been clicked.
             advinfo.Show()
         End If
     End Sub
 
-    Private Sub Button5_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdExit.Click
+    Private Sub cmdExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdExit.Click
         MsgBox(msgstrings("EXITMESSAGE"), MsgBoxStyle.OkOnly + MsgBoxStyle.Information)
         Application.Exit()
     End Sub
 
-    Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSave.Click
+    Private Sub cmdSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSave.Click
         frmsave.Show()
     End Sub
 
@@ -384,23 +384,23 @@ Public Class frmmain
         hardlist.CollapseAll()
     End Sub
 
-    Private Sub ToolStripMenuItem4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSelectAll.Click
+    Private Sub mnuSelectAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSelectAll.Click
         For Each nd As TreeNode In hardlist.Nodes
             nd.Checked = True
         Next
     End Sub
 
-    Private Sub ToolStripMenuItem5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuUnSelectAll.Click
+    Private Sub mnuUnSelectAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuUnSelectAll.Click
         For Each nd As TreeNode In hardlist.Nodes
             nd.Checked = False
         Next
     End Sub
 
-    Private Sub ToolStripMenuItem7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuExpand.Click
+    Private Sub mnuExpand_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuExpand.Click
         hardlist.ExpandAll()
     End Sub
 
-    Private Sub ToolStripMenuItem8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuCollapse.Click
+    Private Sub mnuCollapse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuCollapse.Click
         hardlist.CollapseAll()
     End Sub
     Private Sub mnuBackup_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuBackup.Click
