@@ -45,14 +45,14 @@ Public Class DriverCore
         Return ShellExecute(FrmHwnd, "open", FileName, "", "", 0) > 32
     End Function
 
-    Public Shared Function SendAMail(ByVal SmptProvider As String, ByVal From As String, ByVal MailText As String, ByVal MessageTp As MailMessageType) As Boolean
+    Public Shared Function SendAMail(ByVal SmtpProvider As String, ByVal From As String, ByVal MailText As String, ByVal MessageTp As MailMessageType) As Boolean
         Try
             ' The enum name goes into the subject, e.g. "Prompt Drivers Backup BugReport". The
             ' recipient always comes from settings.
             Dim TheMessage As Net.Mail.MailMessage = New Net.Mail.MailMessage(From, My.Settings.AuthorEmailAddress, "Prompt Drivers Backup " & MessageTp.ToString(), MailText)
             ' The server is asked to report back only when delivery fails.
             TheMessage.DeliveryNotificationOptions = Net.Mail.DeliveryNotificationOptions.OnFailure
-            Dim MailSender As Net.Mail.SmtpClient = New Net.Mail.SmtpClient(SmptProvider)
+            Dim MailSender As Net.Mail.SmtpClient = New Net.Mail.SmtpClient(SmtpProvider)
             MailSender.Send(TheMessage)
             Return True
         Catch Err As Exception
@@ -99,7 +99,7 @@ Public Class DriverCore
                 Try
                     IconValue = CStr(ClassKey.GetValue("Icon"))
                     If Not String.IsNullOrEmpty(IconValue) Then
-                        IconIndex = Integer.Parse(CStr(ClassKey.GetValue("Icon")))
+                        IconIndex = Integer.Parse(IconValue)
                         IconHandle = CType(ExtractIcon(FrmHandle, IconLib, CType(IconIndex, IntPtr)), Integer)
                         ' ExtractIcon returns 0 when the file has no icon at that index and 1 when
                         ' the file is not an executable, DLL or icon file; neither is a usable
@@ -175,7 +175,7 @@ Public Class DriverCore
             ' hard cap of 512.
             Buffer = New StringBuilder(Size.ToInt32(), 512)
             Dim Result As IntPtr = ExpandEnvironmentStrings(Original, Buffer, Size)
-            If Result = CType(0, IntPtr) Then Return Nothing
+            If Result = IntPtr.Zero Then Return Nothing
             Return Buffer.ToString()
         Catch ex As Exception
             Return Nothing
@@ -405,7 +405,7 @@ Public Class DriverCore
             Me.m_type = Tp
         End Sub
 
-        Public ReadOnly Property Descritpion() As String
+        Public ReadOnly Property Description() As String
             Get
                 Return m_description
             End Get
