@@ -39,11 +39,11 @@ Partial Public Class INFParser
         ''' </summary>
         Public ReadOnly Property Length() As Integer
             Get
-                Dim Lenght As Integer = m_End - m_Begin
-                If Lenght < 0 Then
+                Dim Span As Integer = m_End - m_Begin
+                If Span < 0 Then
                     Return -1
                 End If
-                Return Lenght
+                Return Span
             End Get
         End Property
         Private internalProps As Dictionary(Of String, InfProperty) = Nothing
@@ -64,21 +64,19 @@ Partial Public Class INFParser
             Dim index As Integer
             Try
                 Dim PropCollection As New Dictionary(Of String, InfProperty)
-                Dim Line As String
                 Dim ParsedProperty As InfProperty = Nothing
-                Dim MatchedProperty As Text.RegularExpressions.Match
+                Dim MatchedProperty As Match
                 Dim Rem_Match As String
-                Dim GenericArg As Integer = 0
                 For index = m_Begin To m_End
                     ' Drops lines that start with ';', even after blanks, and cuts a trailing ';'
                     ' comment. For example, "CopyFiles = A, B ; x" becomes "CopyFiles = A, B ".
                     ' Lines shorter than two characters give an empty match.
-                    Rem_Match = Text.RegularExpressions.Regex.Match(File(index), "^(?!;|\s*;).[^;]+(?=;|.*(?=$))").Value
+                    Rem_Match = Regex.Match(File(index), StringFilter).Value
                     If Not String.IsNullOrEmpty(Rem_Match) Then
                         If Rem_Match.IndexOf("="c) > -1 Then
                             ' The name ends at the first '='. A line such as "Name=" has no value,
                             ' fails to match, and is skipped.
-                            MatchedProperty = Text.RegularExpressions.Regex.Match(Rem_Match, "^\s*(?<name>.+?)\s*=(?<value>.+)$")
+                            MatchedProperty = Regex.Match(Rem_Match, PropertySplitter)
                             If MatchedProperty.Success Then
                                 ParsedProperty = New InfProperty
                                 ParsedProperty.Name = MatchedProperty.Groups("name").Value
@@ -87,10 +85,10 @@ Partial Public Class INFParser
                                     ' and positions are preserved.
                                     Dim AllArgs As String() = MatchedProperty.Groups("value").Value.Split(","c)
                                     For Each arg As String In AllArgs
-                                        ParsedProperty.Args.Add(Text.RegularExpressions.Regex.Match(arg, "^\s*(?<filter>.+?)\s*$").Groups("filter").Value)
+                                        ParsedProperty.Args.Add(Regex.Match(arg, ArgumentFilter).Groups("filter").Value)
                                     Next
                                 Else
-                                    ParsedProperty.Args.Add(Text.RegularExpressions.Regex.Match(MatchedProperty.Groups("value").Value, "^\s*(?<filter>.+?)\s*$").Groups("filter").Value)
+                                    ParsedProperty.Args.Add(Regex.Match(MatchedProperty.Groups("value").Value, ArgumentFilter).Groups("filter").Value)
                                 End If
                                 ParsedProperty.PropType = InfPropType.CompleteProperty
                                 If Not PropCollection.ContainsKey(ParsedProperty.Name) Then
@@ -106,14 +104,14 @@ Partial Public Class INFParser
                             ParsedProperty.Name = "GENARG" + index.ToString
                             Dim AllArgs As String() = Rem_Match.Split(","c)
                             For Each arg As String In AllArgs
-                                ParsedProperty.Args.Add(Text.RegularExpressions.Regex.Match(arg, "^\s*(?<filter>.+?)\s*$").Groups("filter").Value)
+                                ParsedProperty.Args.Add(Regex.Match(arg, ArgumentFilter).Groups("filter").Value)
                             Next
                             ParsedProperty.PropType = InfPropType.NoNamedProprety
                             PropCollection.Add(ParsedProperty.Name, ParsedProperty)
                         Else
                             ParsedProperty = New InfProperty
                             ParsedProperty.Name = "GENARG" + index.ToString
-                            ParsedProperty.Args.Add(Text.RegularExpressions.Regex.Match(Rem_Match, "^\s*(?<filter>.+?)\s*$").Groups("filter").Value)
+                            ParsedProperty.Args.Add(Regex.Match(Rem_Match, ArgumentFilter).Groups("filter").Value)
                             ParsedProperty.PropType = InfPropType.OnlyArgument
                             PropCollection.Add(ParsedProperty.Name, ParsedProperty)
                         End If
@@ -149,10 +147,6 @@ Partial Public Class INFParser
     ''' section.
     ''' </summary>
     Private Const SectionExp As String = "\[.+?]+?"
-    ''' <summary>
-    ''' These repeat the patterns written inline in ReadProperties. Changing one does not change the
-    ''' other.
-    ''' </summary>
     Private Const StringFilter As String = "^(?!;|\s*;).[^;]+(?=;|.*(?=$))"
     Private Const PropertySplitter As String = "^\s*(?<name>.+?)\s*=(?<value>.+)$"
     Private Const ArgumentFilter As String = "^\s*(?<filter>.+?)\s*$"

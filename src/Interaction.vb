@@ -13,9 +13,8 @@ Partial Public Class INFParser
         ' and ignores "sub". Returns Nothing for a missing entry or a non-numeric ID.
         Try
             Dim DirID As Integer
-            Dim Directory As InfProperty
+            Dim Directory As InfProperty = Nothing
             Dim DirSection As InfSection = LoadSection("DestinationDirs")
-            Directory = New InfProperty
             If DirSection Is Nothing Then
                 Return Nothing
             End If
@@ -54,22 +53,22 @@ Partial Public Class INFParser
             Dim SectionSwap As InfSection = LoadSection(CompleteSectionName)
             Dim FileList As New List(Of InfFile)
             Dim FunctionSection As InfSection
-            Dim ProperyColl As InfProperty = Nothing
+            Dim PropertyColl As InfProperty = Nothing
             Dim FilesDir As String = GetFileSectionDir(CompleteSectionName)
             If SectionSwap Is Nothing Then
                 Return Nothing
             End If
             ' A non-zero Count is treated as True. Only the first Include file is added, with
             ' IsRight False.
-            If SectionSwap.Properties.TryGetValue("Include", ProperyColl) AndAlso ProperyColl.Args.Count Then
-                Dim CmpltFileName As String = FindFile(ProperyColl.Args.Item(0))
+            If SectionSwap.Properties.TryGetValue("Include", PropertyColl) AndAlso PropertyColl.Args.Count Then
+                Dim CmpltFileName As String = FindFile(PropertyColl.Args.Item(0))
                 If Not CmpltFileName Is Nothing Then
-                    FileList.Add(New InfFile(ProperyColl.Args.Item(0), CmpltFileName, Nothing, True, False))
+                    FileList.Add(New InfFile(PropertyColl.Args.Item(0), CmpltFileName, Nothing, True, False))
                 End If
             End If
-            If SectionSwap.Properties.TryGetValue("CopyFiles", ProperyColl) Then
+            If SectionSwap.Properties.TryGetValue("CopyFiles", PropertyColl) Then
                 ' Each CopyFiles argument names a section. Missing sections are skipped.
-                For Each CopyFileSection As String In ProperyColl.Args
+                For Each CopyFileSection As String In PropertyColl.Args
                     FunctionSection = LoadSection(CopyFileSection)
                     If FunctionSection Is Nothing Then
                         Continue For
@@ -120,7 +119,7 @@ Partial Public Class INFParser
             End If
 
             Dim Section As InfSection
-            Dim prop As New InfProperty
+            Dim prop As InfProperty = Nothing
             ' INF language IDs are four hexadecimal digits: with LCID 1033, the lookup tries
             ' [Strings.0409], then the primary language's [Strings.0009], then [Strings]. Each miss
             ' raises a LoadSection event.
@@ -161,7 +160,6 @@ Partial Public Class INFParser
             ' wins.
             Dim SrcStr As String = "\[" + Name + "\]"
             Dim Section As InfSection
-            Dim ErrCode As Integer = 0
             For index = 0 To m_InfFile.GetUpperBound(0)
                 If Regex.IsMatch(m_InfFile(index), SrcStr, RegexOptions.IgnoreCase) Then
                     ' If no later header is found, the section runs to the last line.
