@@ -86,7 +86,7 @@ Public Class frmsave
     End Function
 
     Public Function Backup(ByVal BackDir As String) As Boolean
-        Dim BackDirBlank As String = New String("*", 50) ' Repeat *** x 50
+        Dim StarLine As String = New String("*", 50) ' Repeat *** x 50
         Dim BackCopied As Integer = 0 ' Contatore dei dispositivi salvati
         Dim FileCopied As Integer ' Numero di file copiati
         Dim errorsOnCopy As Boolean
@@ -124,32 +124,32 @@ Public Class frmsave
             ' because WriteAllLines overwrites it.
             logfile = BackDir & "DrvBackup" & Date.Now.Year & Date.Now.Month & Date.Now.Day & ".txt"
 
-            Log.Add(BackDirBlank)
+            Log.Add(StarLine)
 
             Log.Add(My.Application.Info.ProductName & " " & My.Application.Info.Version.ToString)
             Log.Add(My.Computer.Info.OSFullName & "  " & My.Computer.Info.OSVersion)
             Log.Add(My.Computer.Info.AvailablePhysicalMemory & msgstrings("MEMAVAIL"))
 
-            Log.Add(BackDirBlank)
+            Log.Add(StarLine)
             Log.Add(Spaces)
             Log.Add(Spaces)
 
 
             Log.Add(msgstrings("BACKSTARTED") & Date.Now)
 
-            For Each DevList As Hardware In hrdlist ' Scan the Driver Hardware List
+            For Each Device As Hardware In hrdlist ' Scan the Driver Hardware List
 
                 errorsOnCopy = False ' Non ci sono errori al momento nella copia dei file
                 FileCopied = 0 ' Inizializzazione del contatore dei file copiati
 
-                If Not DevList.Selected Then Continue For 'skip Hradware if not selected
+                If Not Device.Selected Then Continue For 'skip Hradware if not selected
 
-                Dim DeviceNode As TreeNode = treeLog.Nodes.Add(DevList.Description, DevList.Description, 5)   '  Add Hardware node
+                Dim DeviceNode As TreeNode = treeLog.Nodes.Add(Device.Description, Device.Description, 5)   '  Add Hardware node
 
                 Log.Add(Spaces)
-                Log.Add(msgstrings("PROCESSING") & DevList.Description)
+                Log.Add(msgstrings("PROCESSING") & Device.Description)
                 ' Creazione della directory
-                Dim NameDir As String = BackDir & CleanStringForFilename(DevList.Description)
+                Dim NameDir As String = BackDir & CleanStringForFilename(Device.Description)
 
                 If Not CrDir(NameDir) Then    'Create directory copy drivers
 
@@ -163,11 +163,11 @@ Public Class frmsave
                     Continue For
 
                 Else
-                    If DevList.DriverFiles.Count = 0 Then
+                    If Device.DriverFiles.Count = 0 Then
                         Log.Add(msgstrings("NOFILES")) ' No files associated with the device
 
                     Else
-                        For Each infDriverFile In DevList.DriverFiles ' For each files of the device
+                        For Each infDriverFile In Device.DriverFiles ' For each files of the device
                             If infDriverFile.Found Then
                                 If CpFile(infDriverFile.CompleteName, NameDir & "\" & infDriverFile.Name) Then
                                     Log.Add(msgstrings("FILECOPIED") & infDriverFile.Name)
@@ -192,7 +192,7 @@ Public Class frmsave
                         Next
 
 
-                        Log.Add(msgstrings("FILESCOPIED") & FileCopied & "/" & DevList.DriverFiles.Count)
+                        Log.Add(msgstrings("FILESCOPIED") & FileCopied & "/" & Device.DriverFiles.Count)
 
                     End If
 
